@@ -1,5 +1,6 @@
 ' The base form of the program's windows: a top status strip showing the current company, a bottom
-' one with the status line, and the button that opens the settings window.
+' one with the status line, and the button that opens the settings window,
+' kept in front of the controls that a form adds.
 Public Class Form_Pusta
     Inherits Form
 
@@ -7,7 +8,7 @@ Public Class Form_Pusta
     Public TSL_Firma As New ToolStripStatusLabel
     Public SS_Dolny As New StatusStrip
     Public TSL_Status As New ToolStripStatusLabel
-    Public WithEvents _Form_Opcje As New Button With {.Text = "Opcje", .Size = New Size(75, 17)}
+    Public WithEvents _Form_Opcje As New Button With {.Text = "Opcje", .Size = New Size(75, 21)}
 
     Public Sub New()
         SS_Gorny.Items.Add(TSL_Firma)
@@ -17,6 +18,7 @@ Public Class Form_Pusta
 
     Protected Overrides Sub OnLoad(e As EventArgs)
         TSL_Firma.Text = "Firma: " & _Firma_Nazwa
+        _Form_Opcje.BringToFront()
         MyBase.OnLoad(e)
     End Sub
 

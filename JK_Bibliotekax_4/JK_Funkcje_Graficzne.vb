@@ -20,6 +20,8 @@ Public Module JK_Funkcje_Graficzne
                 Dim styl As FlatStyle = przycisk.FlatStyle
                 AddHandler przycisk.MouseEnter, Sub() przycisk.FlatStyle = FlatStyle.Flat
                 AddHandler przycisk.MouseLeave, Sub() przycisk.FlatStyle = styl
+                ' Mono draws no flat border on a button with a background image, so it is drawn here.
+                AddHandler przycisk.Paint, Sub(sender, e) If przycisk.FlatStyle = FlatStyle.Flat Then ControlPaint.DrawBorder(e.Graphics, przycisk.ClientRectangle, przycisk.FlatAppearance.BorderColor, ButtonBorderStyle.Solid)
             End If
             JK_Dodaj_Handler_MouseEnter_Leave(kontrolka)
         Next
