@@ -29,7 +29,7 @@ Public Module JK_Module_Optima
 
         Dim form As Object = sender.FindForm()
 
-        If form._load Or sender.SelectedIndex = -1 Then Return
+        If form._load Then Return
 
         _Firma_Nazwa = sender.Text
         _Firma_Baza = sender.SelectedValue

@@ -84,6 +84,7 @@ Public Class TestyImport
     <Fact>
     Public Sub Zly_operator_nie_loguje()
         Dim login As CDNBase.ILogin = Nothing
+        Okno().Close()
 
         Assert.False(JK_CDN_Logowanie_OPT("KB", Nothing, New CDNBase.Application, login, False, "NIKT", False))
         Assert.Null(login)

@@ -18,6 +18,8 @@ Public Class TestyStart
 
     <Fact>
     Public Sub Licencja_bez_odpowiedzi_serwera_daje_DEMO()
+        Okno().Close()
+
         Assert.False(Sprawdz_Licencje("KB;KP"))
         Assert.True(_Czy_Wersja_Demo)
         Assert.Equal("DEMO", _Licencja_Wersja)
@@ -68,6 +70,7 @@ Public Class TestyStart
 
         Assert.Equal("Domyślna", Rejestr_Odczytaj(nazwa, False))
         Assert.Equal("", Rejestr_Odczytaj("Nie ma takiego parametru", False))
+        MyApp_Par_Dodatkowe.Parametry.Remove(nazwa)
     End Sub
 
 End Class
