@@ -27,7 +27,7 @@ Public Class TestyImport
         Assert.Equal(2, zapisy("BP 1/2024")("BZp_PodmiotID"))
         Assert.Equal(1, zapisy("BP 1/2024")("BZp_BNaID"))
         Assert.Equal(-1, zapisy("BW 1/2024")("BZp_Kierunek"))
-        Assert.Equal(zapisy("BW 1/2024")("BZp_PodmiotID"), Wiersze("CDN.Kontrahenci", "Knt_Kod = 'GAMMA' AND Knt_Nip = '5550001122'").Rows(0)("Knt_KntID"))
+        Assert.Equal(zapisy("BW 1/2024")("BZp_PodmiotID"), Wiersze("CDN.Kontrahenci", "Knt_Kod = @p0 AND Knt_Nip = @p1", "GAMMA", "5550001122").Rows(0)("Knt_KntID"))
         Assert.Equal(DBNull.Value, zapisy("BW 1/2024")("BZp_BNaID"))
         Assert.Equal(1, zapisy("BP 2/2024")("BZp_PodmiotID"))
         Assert.Equal("Jan Kowalski", zapisy("BP 2/2024")("BZp_Nazwa1"))
@@ -51,10 +51,10 @@ Public Class TestyImport
             Przywroc_Ustawienie("Jako numer obcy w Optimie użyj <Numer obcy/Opis>")
         End Try
 
-        Dim zapis = Wiersze("CDN.BnkZapisy", "BZp_NumerObcy = 'zaliczka'").Rows(0)
+        Dim zapis = Wiersze("CDN.BnkZapisy", "BZp_NumerObcy = @p0", "zaliczka").Rows(0)
         Assert.Equal({"KP 7/2024", "1", "Delta s.c.", KASA_RAPORT.ToString, "1"}, {zapis("BZp_Opis"), zapis("BZp_PodmiotID"), zapis("BZp_Nazwa1"), zapis("BZp_BRpID"), zapis("BZp_Kierunek")}.Select(Function(w) w.ToString))
-        Assert.Empty(Wiersze("CDN.BnkZapisy", "BZp_Opis = 'BP 7/2024' OR BZp_NumerObcy = 'BP 7/2024'").Rows)
-        Assert.Empty(Wiersze("CDN.Kontrahenci", "Knt_Kod = 'DELTA'").Rows)
+        Assert.Empty(Wiersze("CDN.BnkZapisy", "BZp_Opis = @p0 OR BZp_NumerObcy = @p0", "BP 7/2024").Rows)
+        Assert.Empty(Wiersze("CDN.Kontrahenci", "Knt_Kod = @p0", "DELTA").Rows)
         form.Close()
     End Sub
 
