@@ -211,16 +211,24 @@ Public Class Form1
             Bankowe.AddRange(Rejestr_Odczytaj("Importuj dokumenty przychodowe bankowe <BP;BP1;BP2>", False).ToString.Trim.Split(";"))
             Bankowe.AddRange(Rejestr_Odczytaj("Importuj dokumenty rozchodowe bankowe <BW;BW1;BW2>", False).ToString.Trim.Split(";"))
 
-            ' The acronym is cut from the display text built in Form1_Load. For example, with
-            ' "[KASA] Kasa główna", "]" is at position 6, so Mid(text, 2, 4) gives "KASA".
-            JK_EPP_KB_Dodaj_ZapisKB(Mid(ComboBox_Rejestr.Text, 2, InStr(ComboBox_Rejestr.Text, "]") - 2),
-                                    (dt.Rows(0).Item("BRa_Typ") <> 1), CInt(ComboBox_Raport.SelectedValue), Bankowe, Kasowe, Me, RadioButton_Zakladaj_Brakujacych_KNT)
+            ' An error before the entries, such as a register with no report, is reported, and the
+            ' session is still logged out.
+            Try
+
+                ' The acronym is cut from the display text built in Form1_Load. For example, with
+                ' "[KASA] Kasa główna", "]" is at position 6, so Mid(text, 2, 4) gives "KASA".
+                JK_EPP_KB_Dodaj_ZapisKB(Mid(ComboBox_Rejestr.Text, 2, InStr(ComboBox_Rejestr.Text, "]") - 2),
+                                        (dt.Rows(0).Item("BRa_Typ") <> 1), CInt(ComboBox_Raport.SelectedValue), Bankowe, Kasowe, Me, RadioButton_Zakladaj_Brakujacych_KNT)
+
+                ' The import button is disabled only after a successful login and run, so the same
+                ' loaded file is not posted a second time by accident.
+                Button_Zapisz.Enabled = False
+
+            Catch ex As Exception
+                _Bledy_Obsluga_Komunikatow_Catch("#CBłąd!", ex, JK_Funkcje_Graficzne._Tlo.Czerwony, JK_Funkcje_Graficzne._Ikona.Blad)
+            End Try
 
             Wylogowanie(Nothing, False)
-
-            ' The import button is disabled only after a successful login and run, so the same
-            ' loaded file is not posted a second time by accident.
-            Button_Zapisz.Enabled = False
 
         End If
 
@@ -462,7 +470,7 @@ Public Class Form1
                             Wstawiany_KP.DataDok = KB_lok.DataDok
 
                         Catch ex As Exception
-                            JK_Bibliotekax_4.oo()
+                            _Bledy_Obsluga_Komunikatow_Catch("#PBłąd ustawienia daty dokumentu " & KB_lok.DataDok & ", nie ustawię jej na zapisie! ", ex, JK_Funkcje_Graficzne._Tlo.Czerwony, JK_Funkcje_Graficzne._Ikona.Blad)
                         End Try
 
                         If KB_lok.RachunekNr.Trim <> "" Then
@@ -533,6 +541,10 @@ Public Class Form1
                                             ' conversion to Double follows the current culture,
                                             ' and that culture is expected to use a decimal comma.
                                             kwota_rozliczenia = Numer_Do_Rozliczenia.Split("(")(1).Split(")")(0).Replace(".", ",")
+                                        Else
+                                            ' A piece without an amount takes the entry's amount,
+                                            ' which is then limited to what is left of the document.
+                                            kwota_rozliczenia = Wstawiany_KP.KwotaSys
                                         End If
 
                                         ' Everything from the first "(" onward is cut, so the

@@ -28,10 +28,12 @@ Public Class TestyRozliczenia
 
     <Fact>
     Public Sub Zapis_rozlicza_kilka_dokumentow_kwotami_z_nawiasow()
-        Importuj(Dokument("BP", "BP 21/2024", "BETA", "Beta", "7740001454", "FS 13/2024(100.00) FS 14/2024(50.00)", "150.0000"))
+        Importuj(Dokument("BP", "BP 21/2024", "BETA", "Beta", "7740001454", "FS 13/2024(100.00) FS 14/2024(50.00)", "150.0000"),
+                 Dokument("BP", "BP 24/2024", "BETA", "Beta", "7740001454", "FS 13/2024(20.00) FS 14/2024", "60.0000"))
 
-        Assert.Equal(100D, Rozliczono("FS 13/2024"))
-        Assert.Equal(50D, Rozliczono("FS 14/2024"))
+        ' A piece without an amount settles the rest of its entry.
+        Assert.Equal(120D, Rozliczono("FS 13/2024"))
+        Assert.Equal(90D, Rozliczono("FS 14/2024"))
     End Sub
 
 End Class
