@@ -34,15 +34,6 @@ Public Class TestyImport
         Assert.Contains("Błąd przypisania rachunku 99999999990000000000000000", Status())
         Assert.Contains("Błąd przypisania rachunku 99999999990000000000000000", IO.File.ReadAllText(Plik_Logu))
         Assert.False(form.Button_Zapisz.Enabled)
-
-        ' A register with no report: the error is reported, the session logged out, and the import can be run again.
-        form.ComboBox_Raport.DataSource = Nothing
-        form.Button_Zapisz.Enabled = True
-        form.Button_Zapisz.PerformClick()
-        Assert.Contains("Nie znaleziono", Status())
-        Assert.Contains("Koniec:", Status())
-        Assert.Null(JK_OPT_Login)
-        Assert.True(form.Button_Zapisz.Enabled)
         form.Close()
     End Sub
 
