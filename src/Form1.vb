@@ -318,7 +318,7 @@ Public Class Form1
             Dim Opis_Rozliczenia As String
             Dim kwota_rozliczenia As Double
 
-            Dim temp_organ As String()
+            Dim Numery_Do_Rozliczenia As String()
 
             Dim _RozliczeniaKB As OP_KASBOLib.RozliczeniaKB
             Dim _ZdarzeniaKB As OP_KASBOLib.ZdarzeniaKB
@@ -520,9 +520,9 @@ Public Class Form1
                                 ' carry an amount in parentheses. For example, "FS FV 12(150.25)"
                                 ' gives the number "FV 12" (after the three-character prefix is
                                 ' cut) and the amount 150,25.
-                                temp_organ = JK_Split(Opis_Rozliczenia, ") ", StringSplitOptions.RemoveEmptyEntries)
+                                Numery_Do_Rozliczenia = JK_Split(Opis_Rozliczenia, ") ", StringSplitOptions.RemoveEmptyEntries)
 
-                                For Each Numer_Do_Rozliczenia As String In temp_organ
+                                For Each Numer_Do_Rozliczenia As String In Numery_Do_Rozliczenia
 
                                     Try
 
@@ -585,7 +585,7 @@ Public Class Form1
 
                                                 'https://www.e-optimowcy.pl/topic/956-rozliczenie-kb-z-druga-asekuracja/
 
-                                                If temp_organ.Length > 1 Then
+                                                If Numery_Do_Rozliczenia.Length > 1 Then
 
                                                     ' With several documents in one entry, each one gets
                                                     ' a partial amount built from the parsed amount and
