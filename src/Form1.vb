@@ -113,13 +113,11 @@ Public Class Form1
 
         My.Application.DoEvents()
 
-        If 1 = 1 Then
-            Dim dtF As DataTable = Tabela_Select("Fir_Wartosc", "cdn.Firma", "fir_numer=1494", "", False, 0)
+        Dim dtF As DataTable = Tabela_Select("Fir_Wartosc", "cdn.Firma", "fir_numer=1494", "", False, 0)
 
-            ' Only a Fir_Wartosc of "1" turns the flag on. Without a row, the initial True stays.
-            If dtF.Rows.Count > 0 Then
-                sprawdzanie_NIP = IIf(dtF.Rows(0)("Fir_Wartosc") = "1", True, False)
-            End If
+        ' Only a Fir_Wartosc of "1" turns the flag on. Without a row, the initial True stays.
+        If dtF.Rows.Count > 0 Then
+            sprawdzanie_NIP = dtF.Rows(0)("Fir_Wartosc") = "1"
         End If
 
         'Rejestry
