@@ -318,7 +318,6 @@ Public Class Form1
 
             Dim Numery_Do_Rozliczenia As String()
 
-            Dim _RozliczeniaKB As OP_KASBOLib.RozliczeniaKB
             Dim _ZdarzeniaKB As OP_KASBOLib.ZdarzeniaKB
             Dim _ZdarzenieKB As OP_KASBOLib.ZdarzenieKB
 
@@ -523,8 +522,6 @@ Public Class Form1
                                 For Each Numer_Do_Rozliczenia As String In Numery_Do_Rozliczenia
 
                                     Try
-
-                                        _RozliczeniaKB = JK_OPT_Sesja.CreateObject("CDN.RozliczeniaKB")
 
                                         ' With the prefix option off, the first three characters
                                         ' are dropped, so "FS FV 12" becomes "FV 12". A piece
