@@ -1,4 +1,4 @@
-' Reading an EPP file: job 4.
+' Reading an EPP file.
 Public Class TestyEPP
 
     Private Shared Function Opis(_Zapis As JK_Struktury.ZapisyKB_Class.ZapisKB) As String

@@ -1,4 +1,4 @@
-' The import into Optima's stand-in, and the reporting of errors: jobs 5 and 8.
+' The import into Optima's stand-in, and the reporting of errors.
 Public Class TestyImport
 
     Private Const BANK_RAPORT = 3, KASA_RAPORT = 1

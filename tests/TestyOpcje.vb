@@ -1,4 +1,4 @@
-' The settings window: job 7.
+' The settings window.
 Public Class TestyOpcje
 
     <Fact>

@@ -1,4 +1,4 @@
-' Settling the imported entries with VAT documents: job 6.
+' Settling the imported entries with VAT documents.
 Public Class TestyRozliczenia
 
     Private Shared Function Rozliczono(_Numer As String) As Decimal

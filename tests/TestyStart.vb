@@ -1,4 +1,4 @@
-' The start and the main window: jobs 1, 2, 3 and 9.
+' The start and the main window.
 Public Class TestyStart
 
     <Fact>
